@@ -1,0 +1,3 @@
+Partial Class CalmevioProgressBar
+
+End Class

@@ -1,0 +1,50 @@
+Namespace WelbeTro
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class CalmevioBitInputArray
+    Inherits System.Windows.Forms.UserControl
+
+    'UserControl überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.BitInputSample = New WelbeTro.CalmevioBitInput()
+        Me.SuspendLayout()
+        '
+        'BitInputSample
+        '
+        Me.BitInputSample.Checked = True
+        Me.BitInputSample.Location = New System.Drawing.Point(2, 0)
+        Me.BitInputSample.Name = "BitInputSample"
+        Me.BitInputSample.TabIndex = 0
+        Me.BitInputSample.Visible = False
+        '
+        'CalmevioBitInputArray
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.BitInputSample)
+        Me.Name = "BitInputArray"
+        Me.Size = New System.Drawing.Size(53, 49)
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents BitInputSample As CalmevioBitInput
+End Class
+End Namespace
