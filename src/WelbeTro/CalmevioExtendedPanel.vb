@@ -600,7 +600,7 @@ Namespace WelbeTro
             ''' Added to the BehaviorService in Initialize and removed in Dispose, so the glyph
             ''' stops drawing once this designer is gone.
             ''' </summary>
-            Friend Adorner As Behavior.Adorner
+            Friend Adorner As System.Windows.Forms.Design.Behavior.Adorner
             Private _DiamondRadiusGlyph As Global.WelbeTro.CalmevioExtendedPanelDesigner.DiamondRadiusGlyph
 
             Friend WithEvents SelectionService As ISelectionService = Nothing
@@ -633,7 +633,7 @@ Namespace WelbeTro
                 SelectionService = CType(Me.GetService(GetType(ISelectionService)), ISelectionService)
                 ChangeService = CType(Me.GetService(GetType(IComponentChangeService)), IComponentChangeService)
 
-                Adorner = New Behavior.Adorner()
+                Adorner = New System.Windows.Forms.Design.Behavior.Adorner()
                 Me.BehaviorService.Adorners.Add(Adorner)
 
                 _DiamondRadiusGlyph = New Global.WelbeTro.CalmevioExtendedPanelDesigner.DiamondRadiusGlyph(Me)
