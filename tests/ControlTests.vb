@@ -25,3 +25,30 @@ Public Class ControlTests
         Assert.Equal("x", box.Prompt)
     End Sub
 End Class
+
+Public Class ScaledPictureBoxTests
+    <Fact>
+    Public Sub ExtendModeGrowsTheScaledSizeWithTheControl()
+        Dim box As New CalmevioScaledPictureBox With {.Size = New Size(200, 100)}
+        box.ScalingMode = CalmevioScaledPictureBox.ScalingModes.Extend
+        Dim changes = 0
+        AddHandler box.ScaleChanged, Sub() changes += 1
+        box.Size = New Size(400, 100)
+        Assert.Equal(New SizeF(2000, 1000), box.ScaledSize)
+        Assert.Equal(1, changes)
+    End Sub
+End Class
+
+Public Class TrackBarTests
+    <Fact>
+    Public Sub LabelsFollowTheControlsColours()
+        Dim bar = ControlTests.Shown(New CalmevioLabeledVerticalTrackBar())
+        bar.BackColor = Color.Red
+        bar.ForeColor = Color.Blue
+        Dim labels = bar.Controls.OfType(Of Label)().Where(Function(l) l.Text <> bar.Caption).ToList()
+        Assert.Equal(3, labels.Count)
+        Assert.All(labels, Sub(l) Assert.Equal(Color.Red, l.BackColor))
+        Assert.All(labels, Sub(l) Assert.Equal(Color.Blue, l.ForeColor))
+        bar.FindForm().Close()
+    End Sub
+End Class

@@ -256,9 +256,9 @@ Friend Class InternalMsgBoxEx
         Me.IconSize = mIconSize
 
         AdjustFormHeight()
-        ' The MsgTypes value is used directly as the image index, so it must follow the order of
-        ' both image lists: info, important, warning, error, question.
-        lblIcon.ImageIndex = MsgType
+        ' MsgTypes starts with None, so Information (1) takes the first image of both image lists:
+        ' info, important, warning, error, question.
+        lblIcon.ImageIndex = MsgType - 1
 
     End Sub
     '--------------------------------------------------------------------------------

@@ -370,6 +370,9 @@ Public Class CalmevioLabeledVerticalTrackBar
     End Sub
 
     Private Sub ControlBackColorChangedHandler(sender As Object, e As System.EventArgs) Handles Me.BackColorChanged
+        For Each c As Label In _LabelControls
+            c.BackColor = Me.BackColor
+        Next
     End Sub
 
     Private Sub ControlForeColorChangedHandler(sender As Object, e As EventArgs) Handles Me.ForeColorChanged

@@ -486,7 +486,7 @@ Public Class CalmevioScaledPictureBox
 
 #Region "Event Handlers"
     Private _OrgSize As New Size(0, 0)
-    Private _OrgScale As SizeF
+    Private _OrgScale As SizeF = _ScaledSize
 
     Private Sub CalmevioScaledPictureBox_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         ' The first resize records the starting pixel size if ScalingMode has not set one yet.
