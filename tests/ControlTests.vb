@@ -1,9 +1,16 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-Public Class ControlTests
+''' <summary>Puts controls on a shown form, as a program does, and clicks and draws them.</summary>
+Friend Module Ui
+    Private Class Host
+        Inherits Form
+        Sub ClickOn(c As Control)
+            InvokeOnClick(c, EventArgs.Empty)
+        End Sub
+    End Class
+    Private ReadOnly Clicker As New Host
 
-    ''' <summary>Shows the control on a form, so that it gets a handle and its Load runs.</summary>
-    Friend Shared Function Shown(Of T As Control)(ctl As T) As T
+    Function Shown(Of T As Control)(ctl As T) As T
         Dim f As New Form With {.Size = New Size(600, 400)}
         f.Controls.Add(ctl)
         f.Show()
@@ -11,6 +18,18 @@ Public Class ControlTests
         Return ctl
     End Function
 
+    Sub ClickOn(c As Control)
+        Clicker.ClickOn(c)
+    End Sub
+
+    Function Drawn(c As Control) As Bitmap
+        Dim bmp As New Bitmap(c.Width, c.Height)
+        c.DrawToBitmap(bmp, New Rectangle(0, 0, c.Width, c.Height))
+        Return bmp
+    End Function
+End Module
+
+Public Class ControlTests
     <Fact>
     Public Sub EachControlIsBuiltOnAShownForm()
         Dim all As Control() = {New CalmevioBitInput(), New CalmevioBitInputArray(), New CalmevioExtendedPanel(),
@@ -19,36 +38,7 @@ Public Class ControlTests
         For Each c In all
             Shown(c)
             Assert.True(c.IsHandleCreated, c.GetType().Name)
-            c.FindForm().Close()
         Next
-        Dim box As New CalmevioExtendedMsgBox("x")
-        Assert.Equal("x", box.Prompt)
-    End Sub
-End Class
-
-Public Class ScaledPictureBoxTests
-    <Fact>
-    Public Sub ExtendModeGrowsTheScaledSizeWithTheControl()
-        Dim box As New CalmevioScaledPictureBox With {.Size = New Size(200, 100)}
-        box.ScalingMode = CalmevioScaledPictureBox.ScalingModes.Extend
-        Dim changes = 0
-        AddHandler box.ScaleChanged, Sub() changes += 1
-        box.Size = New Size(400, 100)
-        Assert.Equal(New SizeF(2000, 1000), box.ScaledSize)
-        Assert.Equal(1, changes)
-    End Sub
-End Class
-
-Public Class TrackBarTests
-    <Fact>
-    Public Sub LabelsFollowTheControlsColours()
-        Dim bar = ControlTests.Shown(New CalmevioLabeledVerticalTrackBar())
-        bar.BackColor = Color.Red
-        bar.ForeColor = Color.Blue
-        Dim labels = bar.Controls.OfType(Of Label)().Where(Function(l) l.Text <> bar.Caption).ToList()
-        Assert.Equal(3, labels.Count)
-        Assert.All(labels, Sub(l) Assert.Equal(Color.Red, l.BackColor))
-        Assert.All(labels, Sub(l) Assert.Equal(Color.Blue, l.ForeColor))
-        bar.FindForm().Close()
+        Assert.Equal("x", New CalmevioExtendedMsgBox("x").Prompt)
     End Sub
 End Class

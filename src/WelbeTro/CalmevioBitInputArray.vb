@@ -112,7 +112,7 @@ Public Class CalmevioBitInputArray
             ' Fills from the least significant bit at the end of the array. Bits above Length are
             ' dropped.
             For i As Integer = BitInputs.Length - 1 To 0 Step -1
-                BitInputs(i).Checked = (value And 1) > 0
+                BitInputs(i).Checked = (value And 1UL) > 0
                 value >>= 1
             Next
         End Set

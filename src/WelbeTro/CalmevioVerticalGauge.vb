@@ -704,7 +704,7 @@ End Sub
 		End Get
 		Set(ByVal Value As Single)
 			If _ScaleMaximum <> Value Then
-				If _ScaleMaximum <= _ScaleMinimum AndAlso CheckValues Then Throw New ArgumentException("Maximum ≤ Minimum")
+				If Value <= _ScaleMinimum AndAlso CheckValues Then Throw New ArgumentException("Maximum ≤ Minimum")
 				_ScaleMaximum = Value
                 ' Lowering the maximum clamps the value and both stop points straight into their
                 ' fields, bypassing the range checks in their setters.
@@ -727,7 +727,7 @@ End Sub
         End Get
         Set(ByVal Value As Single)
             If _ScaleMinimum <> Value Then
-                If _ScaleMinimum >= _ScaleMaximum AndAlso CheckValues Then Throw New ArgumentException("Minimum ≥ Maximum")
+                If Value >= _ScaleMaximum AndAlso CheckValues Then Throw New ArgumentException("Minimum ≥ Maximum")
                 _ScaleMinimum = Value
                 ' Raising the minimum clamps the value and both stop points straight into their
                 ' fields.
