@@ -136,8 +136,9 @@ Public Class ResourceAttributeTests
     <Fact>
     Public Sub TheLibrarysAttributesReadItsResources()
         Dim gauge = TypeDescriptor.GetProperties(GetType(CalmevioVerticalGauge))
-        Assert.Equal("Scale", gauge("ScaleMinorTicksDelta").Category)
-        Assert.Equal("Gets or sets the value between two minor ticks", gauge("ScaleMinorTicksDelta").Description)
+        For Each expected In {("ScaleColor", "Scale", "The Color of the scale"), ("BarWidth", "Bar", "Gets or sets the width of the bar")}
+            Assert.Equal((expected.Item2, expected.Item3), (gauge(expected.Item1).Category, gauge(expected.Item1).Description))
+        Next
         Dim panel = TypeDescriptor.GetProperties(GetType(CalmevioExtendedPanel))
         Assert.Equal("Gets or sets the alignment of the text", panel("TextAlign").Description)
     End Sub

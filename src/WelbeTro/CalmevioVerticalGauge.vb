@@ -329,8 +329,8 @@ End Sub
 
 	Private _BarWidth As Integer = 20
 	<System.ComponentModel.DefaultValue(20)> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarWidthDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarWidthDescr")> _
 	<System.ComponentModel.RefreshProperties(System.ComponentModel.RefreshProperties.All)> _
 	Public Property BarWidth() As Integer
 		Get
@@ -344,8 +344,8 @@ End Sub
 
 	Private _BarBorderWidth As Integer = 1
 	<System.ComponentModel.DefaultValue(1)> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarBorderWidthDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarBorderWidthDescr")> _
 	<System.ComponentModel.RefreshProperties(System.ComponentModel.RefreshProperties.All)> _
 	Public Property BarBorderWidth() As Integer
 		Get
@@ -359,8 +359,8 @@ End Sub
 
 	Private _BarBorderColor As Color = Color.Black
 	<System.ComponentModel.DefaultValue(GetType(Color), "Black")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarBorderColorDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarBorderColorDescr")> _
 	Public Property BarBorderColor() As Color
 		Get
 			Return _BarBorderColor
@@ -373,8 +373,8 @@ End Sub
 
 	Private _BarBackColor As Color = Color.Black
 	<System.ComponentModel.DefaultValue(GetType(Color), "Black")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarBackColorDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarBackColorDescr")> _
 	Public Property BarBackColor() As Color
 		Get
 			Return _BarBackColor
@@ -387,8 +387,8 @@ End Sub
 
 	Private _BarColor1 As Color = Color.LimeGreen
 	<System.ComponentModel.DefaultValue(GetType(Color), "LimeGreen")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBar1Descr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBar1Descr")> _
 	Public Property BarColor1() As Color
 		Get
 			Return _BarColor1
@@ -401,8 +401,8 @@ End Sub
 
 	Private _BarColor2 As Color = Color.Yellow
 	<System.ComponentModel.DefaultValue(GetType(Color), "Yellow")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarColor2Descr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarColor2Descr")> _
 	Public Property BarColor2() As Color
 		Get
 			Return _BarColor2
@@ -415,8 +415,8 @@ End Sub
 
 	Private _BarColor3 As Color = Color.OrangeRed
 	<System.ComponentModel.DefaultValue(GetType(Color), "OrangeRed")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBar3Descr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBar3Descr")> _
 	Public Property BarColor3() As Color
 		Get
 			Return _BarColor3
@@ -429,8 +429,8 @@ End Sub
 
 	Private _BarBlockHeight As Integer = 5
 	<System.ComponentModel.DefaultValue(5)> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarBlockHeightDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarBlockHeightDescr")> _
 	Public Property BarBlockHeight() As Integer
 		Get
 			Return _BarBlockHeight
@@ -443,8 +443,8 @@ End Sub
 
 	Private _BarBlockBreakHeight As Integer = 1
 	<System.ComponentModel.DefaultValue(1)> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarGraphBarBlockBreakHeightDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphBarBlockBreakHeightDescr")> _
 	Public Property BarBlockBreakHeight() As Integer
 		Get
 			Return _BarBlockBreakHeight
@@ -457,8 +457,8 @@ End Sub
 
 	Private _BarFillStyle As BarFillStyles = BarFillStyles.Gradient
 	<System.ComponentModel.DefaultValue(GetType(BarFillStyles), "Gradient")> _
-	<System.ComponentModel.Category("CatBarGraphBar")> _
-	<System.ComponentModel.Description("BarBarFillStyleDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatBarGraphBar")> _
+	<GalroNex.CalmevioLibSRDescription("BarBarFillStyleDescr")> _
 	Public Property BarFillStyle() As BarFillStyles
 		Get
 			Return _BarFillStyle
@@ -473,7 +473,7 @@ End Sub
 	<System.ComponentModel.DefaultValue(33.0F)> _
 	<System.ComponentModel.Bindable(True)> _
 	<System.ComponentModel.Category("Behavior")> _
-	<System.ComponentModel.Description("BarBarStopPoint1Descr")> _
+	<GalroNex.CalmevioLibSRDescription("BarBarStopPoint1Descr")> _
 	Public Property BarStopPoint1() As Single
 		Get
 			Return _BarStopPoint1
@@ -492,7 +492,7 @@ End Sub
 	<System.ComponentModel.DefaultValue(66.0F)> _
 	<System.ComponentModel.Bindable(True)> _
 	<System.ComponentModel.Category("Behavior")> _
-	<System.ComponentModel.Description("BarBarStopPoint2Descr")> _
+	<GalroNex.CalmevioLibSRDescription("BarBarStopPoint2Descr")> _
 	Public Property BarStopPoint2() As Single
 		Get
 			Return _BarStopPoint2
@@ -634,8 +634,8 @@ End Sub
 
 	Private _ScaleColor As Color = Color.White
 	<System.ComponentModel.DefaultValue(GetType(Color), "White")> _
-	<GalroNex.CalmevioLibSRDescription("CatScale")> _
-	<System.ComponentModel.Description("BarGraphScaleColorDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatScale")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphScaleColorDescr")> _
 	Public Property ScaleColor() As Color
 		Get
 			Return _ScaleColor
@@ -696,8 +696,8 @@ End Sub
     Private _ScaleMaximum As Single = 100
     <System.ComponentModel.DefaultValue(100.0F)> _
 	<System.ComponentModel.RefreshProperties(System.ComponentModel.RefreshProperties.Repaint)> _
-	<System.ComponentModel.Category("CatScale")> _
-	<System.ComponentModel.Description("BarGraphScaleMaximumDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatScale")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphScaleMaximumDescr")> _
 	Public Property ScaleMaximum() As Single
 		Get
 			Return _ScaleMaximum
@@ -719,8 +719,8 @@ End Sub
 	Private _ScaleMinimum As Single = 0
 	<System.ComponentModel.DefaultValue(0.0F)> _
 	<System.ComponentModel.RefreshProperties(System.ComponentModel.RefreshProperties.Repaint)> _
-	<System.ComponentModel.Category("CatScale")> _
-	<System.ComponentModel.Description("BarGraphScaleMinimumDescr")> _
+	<GalroNex.CalmevioLibSRCategory("CatScale")> _
+	<GalroNex.CalmevioLibSRDescription("BarGraphScaleMinimumDescr")> _
 	Public Property ScaleMinimum() As Single
         Get
             Return _ScaleMinimum
