@@ -12,13 +12,13 @@ Public Class ExampleForm
         ClientSize = New Size(560, 370)
         Dim panel As New CalmevioExtendedPanel With {.Location = New Point(220, 10), .Size = New Size(160, 100), .ShapeCurvature = 15,
             .ShapeBackColor = Color.LightSteelBlue, .ShapeBackColor2 = Color.White, .ShapeGradientMode = CalmevioExtendedPanel.LinearGradientMode.Vertical, .Text = "Panel"}
-        Dim bits As New CalmevioBitInputArray With {.Location = New Point(10, 120), .Length = 16}
+        Dim bits As New CalmevioBitInputArray With {.Location = New Point(10, 120), .Length = 16, .BorderStyle = BorderStyle.FixedSingle}
         bits.Value64 = &HA5C3UL
         Dim led As New CalmevioLED With {.Location = New Point(10, 150), .LedColor = CalmevioLED.LedColors.Green, .LedSize = CalmevioLED.Sizes.Medium_32x32}
-        Dim bit As New CalmevioBitInput With {.Location = New Point(60, 160), .Checked = True}
+        Dim bit As New CalmevioBitInput With {.Location = New Point(60, 160), .Checked = True, .BorderStyle = BorderStyle.FixedSingle}
         Dim track As New CalmevioLabeledVerticalTrackBar With {.Location = New Point(390, 10), .Caption = "Range", .Labels = {"100", "10", "1", "0.1"}}
         Dim gauge As New CalmevioVerticalGauge With {.Location = New Point(460, 10), .Value = 70, .BarFillStyle = CalmevioVerticalGauge.BarFillStyles.TriColor}
-        Dim label As New CalmevioVerticalLabel With {.Location = New Point(220, 120), .Text = "Vertical label"}
+        Dim label As New CalmevioVerticalLabel With {.Location = New Point(300, 120), .Text = "Vertical label"}
         Controls.AddRange({Plot, panel, bits, led, bit, track, gauge, label, ShowBox})
     End Sub
 
