@@ -77,12 +77,12 @@ Public Class MsgBoxTests
                     (ButtonList.YesNoCancel, {DialogResult.Yes, DialogResult.No, DialogResult.Cancel})}
         For Each buttonSet In sets
             For i = 1 To buttonSet.Item2.Length
-                Dim visible = 0
+                Dim visible = 0, button = "Button" & i
                 Dim box As New Box("x", Buttons:=buttonSet.Item1)
                 Dim result = WhileShown(AddressOf box.ShowDialog,
                                         Sub(f)
                                             visible = {"Button1", "Button2", "Button3"}.Count(Function(b) Find(Of Button)(f, b).Visible)
-                                            Click(f, "Button" & i)
+                                            Click(f, button)
                                         End Sub)
                 Assert.Equal(buttonSet.Item2(i - 1), result)
                 Assert.Equal(buttonSet.Item2.Length, visible)
@@ -162,11 +162,11 @@ Public Class MsgBoxTests
             Assert.Equal(pair.Item2, IconKey(New InspectedBox("x", pair.Item1).Form))
         Next
         Assert.False(Find(Of Label)(New InspectedBox("x", MsgTypes.None).Form, "lblIcon").Visible)
-        Dim box As New InspectedBox("x")
-        Dim height = box.Size.Height
-        box.IconSize = Box.IconSizes.Icons64
-        Assert.Equal(New Size(64, 64), Find(Of Label)(box.Form, "lblIcon").ImageList.ImageSize)
-        Assert.Equal(height + 32, box.Size.Height)
+        Dim inspected As New InspectedBox("x")
+        Dim height = inspected.Size.Height
+        inspected.IconSize = Box.IconSizes.Icons64
+        Assert.Equal(New Size(64, 64), Find(Of Label)(inspected.Form, "lblIcon").ImageList.ImageSize)
+        Assert.Equal(height + 32, inspected.Size.Height)
     End Sub
 
     <Fact>
