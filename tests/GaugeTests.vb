@@ -46,7 +46,8 @@ Public Class GaugeTests
         Assert.Contains(labelZero, Function(c) c.R > 200 AndAlso c.G > 200 AndAlso c.B > 200)
         g.ScaleArrangement = Arrangements.Left
         Assert.True(g.ScaleWidth > 20 + 13)
-        Assert.Equal(Color.LimeGreen.ToArgb(), Drawn(g).GetPixel(CInt(g.ScaleWidth) - 10 + 10, 182).ToArgb())
+        ' The bar now starts at the left padding plus the scale's width less the bar's: ScaleWidth - 10.
+        Assert.Equal(Color.LimeGreen.ToArgb(), Drawn(g).GetPixel(CInt(g.ScaleWidth), 182).ToArgb())
         g.ScaleShowValues = False
         Assert.Equal(20 + 13, g.ScaleWidth)
         g.ScaleArrangement = Arrangements.None

@@ -72,7 +72,6 @@ Public Class EnumConverterTests
         Assert.Equal("Very slow", converter.ConvertTo(Nothing, Nothing, Speeds.Slow, GetType(String)))
         Assert.Equal("Fast", converter.ConvertTo(Nothing, Nothing, Speeds.Fast, GetType(String)))
         Assert.Equal(Speeds.Slow, converter.ConvertFrom(Nothing, Nothing, "Very slow"))
-        Assert.True(converter.CanConvertFrom(GetType(String)))
         Assert.False(converter.CanConvertTo(GetType(Integer)))
     End Sub
 

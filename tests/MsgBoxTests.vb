@@ -27,8 +27,8 @@ Public Class MsgBoxTests
     End Function
 
     ''' <summary>
-    ''' Runs the action on the open message box while ShowDialog waits, as a user would, then lets
-    ''' the timer go on ticking until the box is closed.
+    ''' Runs the action once on the open message box while ShowDialog waits, as a user would; the
+    ''' action closes the box. A failing action closes it too, and its exception is thrown here.
     ''' </summary>
     Private Shared Function WhileShown(show As Func(Of DialogResult), action As Action(Of Form)) As DialogResult
         Dim timer As New Timer With {.Interval = 50}
