@@ -66,6 +66,8 @@ Public Class GaugeTests
         Assert.Equal(20, g.BarStopPoint1)
         Assert.Throws(Of ArgumentException)(Sub() g.ScaleMaximum = -10)
         Assert.Throws(Of ArgumentException)(Sub() g.ScaleMinimum = 100)
+        g.Value = 0
+        Assert.True(ComponentModel.TypeDescriptor.GetProperties(g)("Value").ShouldSerializeValue(g))
     End Sub
 
     <Fact>

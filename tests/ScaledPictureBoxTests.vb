@@ -11,6 +11,8 @@ Public Class ScaledPictureBoxTests
         Assert.Equal(Color.Blue.ToArgb(), bmp.GetPixel(50, 99).ToArgb())
         Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(100, 20).ToArgb())
         Assert.Equal(New Point(100, 49), box.Transform(500, 500))
+        Assert.Equal(New Rectangle(0, 49, 100, 50), box.Transform(New Rectangle(0, 0, 500, 500)))
+        Assert.Equal(New Rectangle(0, 49, 100, 50), Rectangle.Round(box.Transform(New RectangleF(0, 0, 500, 500))))
         Dim back = box.InversTransform(New PointF(100, 49))
         Assert.Equal(500, back.X, 3)
         Assert.Equal(500, back.Y, 3)
@@ -44,5 +46,8 @@ Public Class ScaledPictureBoxTests
         box.Size = New Size(400, 100)
         Assert.Equal(New SizeF(2000, 1000), box.ScaledSize)
         Assert.Equal(1, changes)
+        box.ScaledSize = New SizeF(1000, 1000)
+        box.Size = New Size(800, 100)
+        Assert.Equal(New SizeF(2000, 1000), box.ScaledSize)
     End Sub
 End Class

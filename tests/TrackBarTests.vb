@@ -27,6 +27,8 @@ Public Class TrackBarTests
         bar.Index = -1
         Assert.Equal(0, bar.Index)
         Assert.Equal("8", bar.SelectedLabel)
+        bar.Labels = {"only"}
+        Assert.Equal("only", bar.SelectedLabel)
     End Sub
 
     <Fact>

@@ -121,8 +121,8 @@ Namespace GalroNex
       Dim u As Double
       Dim Range As Decimal
 
-      ' The subtraction is done in Long before widening to Decimal.
-      Range = Max - Min
+      ' The subtraction is done in Decimal, so a range wider than Long still fits.
+      Range = CDec(Max) - Min
 
       'Double comprise an integral part and a fractional part of 15 significant decimal digits
       'For example, the value 1234567890.1234567890 is approximated as 1234567890.12345678.

@@ -5,7 +5,7 @@ Imports System.ComponentModel
 
 Namespace WelbeTro
 <DefaultEvent("CheckedChanged")> _
-<DefaultProperty("checked")> _
+<DefaultProperty("Checked")> _
 Public Class CalmevioBitInput
     Inherits System.Windows.Forms.UserControl
 

@@ -51,6 +51,7 @@ Public Class CalmevioBitInputArray
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
         ' Recomputes the fixed size on every resize, so a size set from outside is replaced by the
         ' computed one.
+        MyBase.OnResize(e)
         SetSize()
     End Sub
 
@@ -199,6 +200,7 @@ Public Class CalmevioBitInputArray
 
             For i As Integer = 0 To BitInputs.Length - 1
                 Controls.Remove(BitInputs(i))
+                BitInputs(i).Dispose()
                 BitInputs(i) = Nothing
             Next
 

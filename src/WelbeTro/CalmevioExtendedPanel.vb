@@ -371,7 +371,10 @@ Namespace WelbeTro
             If Me._ShapeBorderWidth > 0 Then
                 Dim pen As New Pen(Me._ShapeBorderColor, Me._ShapeBorderWidth)
                 e.Graphics.DrawPath(pen, gp)
+                pen.Dispose()
             End If
+            ShapeBrush.Dispose()
+            gp.Dispose()
 
         End Sub
 
@@ -510,7 +513,11 @@ Namespace WelbeTro
         Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
             ' Text is drawn at the location precomputed by ComputeTextSize and is skipped when
             ' empty.
-            If Me.Text <> "" Then e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), Me._TextLocation)
+            If Me.Text <> "" Then
+                Using TextBrush As New SolidBrush(Me.ForeColor)
+                    e.Graphics.DrawString(Me.Text, Me.Font, TextBrush, Me._TextLocation)
+                End Using
+            End If
             MyBase.OnPaint(e)
         End Sub
 
@@ -608,6 +615,9 @@ Namespace WelbeTro
 
             Protected Overrides Sub Dispose(ByVal disposing As Boolean)
                 If disposing Then
+                    ' Clearing the WithEvents fields unhooks the service handlers.
+                    SelectionService = Nothing
+                    ChangeService = Nothing
                     If Not (Adorner Is Nothing) Then
                         If Not (Me.BehaviorService Is Nothing) Then
                             Me.BehaviorService.Adorners.Remove(Adorner)
@@ -707,7 +717,9 @@ Namespace WelbeTro
             Dim ff As Point = Me._TextLocation
 
             ' CInt rounds the measured floating-point size to whole pixels.
-            Dim sz As SizeF = Me.CreateGraphics().MeasureString(Me.Text, Me.Font)
+            Dim g As Graphics = Me.CreateGraphics()
+            Dim sz As SizeF = g.MeasureString(Me.Text, Me.Font)
+            g.Dispose()
             Me._TextSize = New Size(CInt(sz.Width), CInt(sz.Height))
 
             ' These starting values are always overwritten by both Select Case blocks.

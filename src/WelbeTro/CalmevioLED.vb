@@ -258,8 +258,12 @@ Public Class CalmevioLED
             ' Pixels outside the ellipse keep alpha 0. The blur skips them and never averages them
             ' in, so the corners stay transparent.
             bmg.FillEllipse(sb, 0, 0, bmBW.Width - 1, bmBW.Height - 1)
+            sbGlass.Dispose()
+            sb.Dispose()
             sb = New SolidBrush(SpotColor)
             bmg.FillEllipse(sb, SpotCenterPos, SpotCenterPos, CurrentSpotWidth, CurrentSpotWidth)
+            sb.Dispose()
+            bmg.Dispose()
             ' The blur box is the spot square grown by the blur width on each side and clamped to
             ' the bitmap. Medium gives 6 - 6 = 0 through 6 + 12 + 6 = 24.
             Dim BlurTop As Integer = SpotCenterPos - CurrentBlurWidth
@@ -279,10 +283,15 @@ Public Class CalmevioLED
             bmg.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             Dim p As New Pen(Color.DarkGray)
             ' bmBW still refers to the bitmap from before the blur, which has the same width and
-            ' height as the blurred clone.
+            ' height as the blurred clone. It is disposed once the outline is drawn.
             bmg.DrawEllipse(p, 0, 0, bmBW.Width - 1, bmBW.Height - 1)
+            p.Dispose()
+            bmg.Dispose()
+            bmBW.Dispose()
             bmBW = Nothing
+            Dim OldImage As Image = PB.Image
             PB.Image = tstBitmap
+            If OldImage IsNot Nothing Then OldImage.Dispose()
         End If
     End Sub
 #End Region

@@ -279,11 +279,13 @@ Public Class CalmevioLabeledVerticalTrackBar
             If sz.Height > max_height Then max_height = sz.Height
 
         Next
+        g.Dispose()
         max_width -= 4
         max_height += 8
 
         ' Compute free space
-        Dim offset As Single = CSng(TrackBar1.Height - 13 - 14) / (Labels.Length - 1)
+        ' A single label takes the whole height as its step, so the division never gives infinity.
+        Dim offset As Single = CSng(TrackBar1.Height - 13 - 14) / Math.Max(Labels.Length - 1, 1)
         ' Capping the height at the tick spacing keeps neighbouring labels from overlapping.
         If max_height > offset Then max_height = offset
 
@@ -330,8 +332,9 @@ Public Class CalmevioLabeledVerticalTrackBar
 
     Private Sub TrackBar1GotFocusHandler(sender As Object, e As System.EventArgs) Handles TrackBar1.GotFocus
         ' The focus rectangle is drawn around the whole control, not the clipped TrackBar.
-        ControlPaint.DrawFocusRectangle(Graphics.FromHwnd(Me.Handle),
-                                        Me.ClientRectangle)
+        Using g As Graphics = Graphics.FromHwnd(Me.Handle)
+            ControlPaint.DrawFocusRectangle(g, Me.ClientRectangle)
+        End Using
     End Sub
 
     Private Sub TrackBar1LostFocusHandler(sender As Object, e As System.EventArgs) Handles TrackBar1.LostFocus
@@ -364,7 +367,7 @@ Public Class CalmevioLabeledVerticalTrackBar
 
     Private Sub ControlPaintHandler(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         If TrackBar1.Focused Then
-            ControlPaint.DrawFocusRectangle(Graphics.FromHwnd(Me.Handle),
+            ControlPaint.DrawFocusRectangle(e.Graphics,
                                         Me.ClientRectangle)
         End If
     End Sub

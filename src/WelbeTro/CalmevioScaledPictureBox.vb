@@ -52,8 +52,10 @@ Public Class CalmevioScaledPictureBox
 
             If Value <> _ScaledSize Then
                 _ScaledSize = Value
-                ' Also becomes the reference range that Extend mode scales from on resize.
+                ' Also becomes the reference range, at the current pixel size, that Extend mode
+                ' scales from on resize.
                 _OrgScale = Value
+                _OrgSize = Size
                 Invalidate()
                 OnScaleChanged()
             End If
@@ -153,16 +155,16 @@ Public Class CalmevioScaledPictureBox
         Dim pts As PointF() = New PointF() {rct.Location,
                                                                             New PointF(rct.Right, rct.Bottom)}
         Me._TransformMatrix.TransformPoints(pts)
-        ' Height is pts(0).Y minus pts(1).Y because Y is inverted: the larger scaled Bottom maps
-        ' to a smaller pixel Y, so a positive scaled height stays positive.
-        Return New RectangleF(pts(0).X, pts(0).Y, pts(1).X - pts(0).X, pts(0).Y - pts(1).Y)
+        ' Y is inverted: the larger scaled Bottom maps to the smaller pixel Y, so it gives the top
+        ' on screen, and a positive scaled height stays positive as pts(0).Y minus pts(1).Y.
+        Return New RectangleF(pts(0).X, pts(1).Y, pts(1).X - pts(0).X, pts(0).Y - pts(1).Y)
     End Function   'Transform
 
     Public Overloads Function Transform(ByVal rct As Rectangle) As Rectangle
         Dim pts As Point() = New Point() {rct.Location,
                                                                           New Point(rct.Right, rct.Bottom)}
         Me._TransformMatrix.TransformPoints(pts)
-        Return New Rectangle(pts(0).X, pts(0).Y, pts(1).X - pts(0).X, pts(0).Y - pts(1).Y)
+        Return New Rectangle(pts(0).X, pts(1).Y, pts(1).X - pts(0).X, pts(0).Y - pts(1).Y)
     End Function   'Transform
 
     ''' <summary>
@@ -203,6 +205,7 @@ Public Class CalmevioScaledPictureBox
         Dim rct As Rectangle = ClientRectangle
         Dim sx As Single = rct.Width / _ScaledSize.Width
         Dim sy As Single = -rct.Height / _ScaledSize.Height
+        _TransformMatrix.Dispose()
         _TransformMatrix = New Matrix
         _TransformMatrix.Translate(-_Origin.X, -_Origin.Y)
         ' Append keeps the order translate, scale, translate. Prepending would apply the scale
@@ -489,7 +492,7 @@ Public Class CalmevioScaledPictureBox
     Private _OrgScale As SizeF = _ScaledSize
 
     Private Sub CalmevioScaledPictureBox_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        ' The first resize records the starting pixel size if ScalingMode has not set one yet.
+        ' The first resize records the starting pixel size if ScalingMode or ScaledSize has not set one yet.
         If _OrgSize.Width = 0 AndAlso _OrgSize.Height = 0 Then _OrgSize = Size
         ' Extend keeps units per pixel constant by growing the scaled range with the control. A
         ' 1000x1000 range at 200x100 pixels becomes 2000x1000 when the control is widened to

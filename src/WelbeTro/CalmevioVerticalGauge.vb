@@ -124,6 +124,7 @@ Public Class CalmevioVerticalGauge
 		End If
 		If _ScaleMajorTicksLength > 0 Then _ScaleWidth += _ScaleMajorTicksLength + LargeTicksPadding
 	End If
+	gr.Dispose()
 
 	' Left puts labels at the left padding, then ticks, then the bar. Right puts the bar at the
 	' left padding, with ticks and labels after it. Example for Left: padding 10 and label width
@@ -167,6 +168,7 @@ End Sub
     Private Sub FillSolid(ByVal gr As Graphics)
         Dim br As New SolidBrush(_BarColor1)
         gr.FillRectangle(br, ColoredRect)
+        br.Dispose()
     End Sub
 
     Private Sub FillGradient(ByVal gr As Graphics)
@@ -176,6 +178,7 @@ End Sub
         Dim GradientRect As New RectangleF(BarLeft + _BarBorderWidth, BarTop + _BarBorderWidth - 1, _BarWidth - 2 * _BarBorderWidth, BarRectHeight + 2)
         Dim br As New Drawing2D.LinearGradientBrush(GradientRect, _BarColor3, _BarColor1, Drawing2D.LinearGradientMode.Vertical)
 		gr.FillRectangle(br, ColoredRect)
+		br.Dispose()
 	End Sub
 
 	''' <summary>
@@ -203,6 +206,7 @@ End Sub
 		Dim y As Single = BarTop + BarHeight - h - _BarBorderWidth
 		rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h)
 		gr.FillRectangle(br, rc)
+		br.Dispose()
 		If Not TooSmall Then
 			If FillHeight >= gh Then
 				h = gh
@@ -215,12 +219,14 @@ End Sub
 			' The second band starts where the first one ends, so its height is h minus zh, not h.
 			rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - zh)
 			gr.FillRectangle(br, rc)
+			br.Dispose()
 			If Not TooSmall Then
 				h = FillHeight
 				br = New SolidBrush(_BarColor3)
 				y = BarTop + BarHeight - h - _BarBorderWidth
 				rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - gh)
 				gr.FillRectangle(br, rc)
+				br.Dispose()
 			End If
 		End If
 	End Sub
@@ -321,6 +327,10 @@ End Sub
 
         End If
 
+        p.Dispose()
+        TextBrush.Dispose()
+        BrBarBorder.Dispose()
+        BrBarBack.Dispose()
     End Sub
 
 #End Region
@@ -672,7 +682,7 @@ End Sub
     End Property
 
     Private _Value As Single = 100
-    <System.ComponentModel.DefaultValue(0.0F)> _
+    <System.ComponentModel.DefaultValue(100.0F)> _
 	<System.ComponentModel.Bindable(True)> _
 	<System.ComponentModel.Category("Behavior")> _
     <System.ComponentModel.Description("BarGraphBarValueDescr")> _
@@ -690,6 +700,7 @@ End Sub
             ComputeGraphics()
             Dim rds As New Region(BarBorderRect)
             Invalidate(rds)
+            rds.Dispose()
         End Set
     End Property
 

@@ -25,6 +25,8 @@ Public Class CalmevioVerticalLabel
 	End Sub
 
 	Private Sub CreateImage()
+		' Every path below replaces the bitmap of the last paint.
+		bmp.Dispose()
 		If lblDummy Is Nothing Then
 			bmp = New Drawing.Bitmap(1, 1)
 			Exit Sub
@@ -62,7 +64,9 @@ Public Class CalmevioVerticalLabel
 				TmpImg.RotateFlip(Drawing.RotateFlipType.Rotate270FlipNone)
 			End If
 		End If
+		Dim OldImg As Drawing.Image = Me.lblDummy.Image
 		Me.lblDummy.Image = TmpImg
+		If OldImg IsNot Nothing Then OldImg.Dispose()
 		Me.lblDummy.ImageAlign = RotateAlignment(mTextDrawMode, mImageAlign)
 		Me.lblDummy.Text = Me.Text
 		Me.lblDummy.Refresh()
