@@ -492,7 +492,8 @@ Public Class CalmevioScaledPictureBox
     Private _OrgScale As SizeF = _ScaledSize
 
     Private Sub CalmevioScaledPictureBox_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        ' The first resize records the starting pixel size if ScalingMode or ScaledSize has not set one yet.
+        ' The first resize records the starting pixel size if ScalingMode or ScaledSize has not
+        ' set one yet.
         If _OrgSize.Width = 0 AndAlso _OrgSize.Height = 0 Then _OrgSize = Size
         ' Extend keeps units per pixel constant by growing the scaled range with the control. A
         ' 1000x1000 range at 200x100 pixels becomes 2000x1000 when the control is widened to
