@@ -24,8 +24,8 @@ End Class
 Friend NotInheritable Class CalmevioLibSRCategoryAttribute
     Inherits CalmevioSRCategoryAttribute
 
-    Public Sub New(ByVal NategoryName As String)
-        MyBase.New(NategoryName)
+    Public Sub New(ByVal CategoryName As String)
+        MyBase.New(CategoryName)
     End Sub
 
     Protected Overrides Function GetResourceString(ByVal Name As String) As String

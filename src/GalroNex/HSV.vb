@@ -215,9 +215,9 @@ Public Structure HSV
     End Function
     Private Function ToRgb() As Color
 
-        Dim L_XR As Single
-        Dim L_XG As Single
-        Dim L_XB As Single
+        Dim xR As Single
+        Dim xG As Single
+        Dim xB As Single
 
         Dim iH As Integer
         Dim F As Single
@@ -229,9 +229,9 @@ Public Structure HSV
         If mSaturation = 0.0F Then
 
             'Grayscale color
-            L_XR = mValue
-            L_XG = mValue
-            L_XB = mValue
+            xR = mValue
+            xG = mValue
+            xB = mValue
 
         Else
 
@@ -245,39 +245,39 @@ Public Structure HSV
 
             Select Case iH
                 Case 0, 6
-                    L_XR = mValue
-                    L_XG = K
-                    L_XB = M
+                    xR = mValue
+                    xG = K
+                    xB = M
                 Case 1
-                    L_XR = N
-                    L_XG = mValue
-                    L_XB = M
+                    xR = N
+                    xG = mValue
+                    xB = M
                 Case 2
-                    L_XR = M
-                    L_XG = mValue
-                    L_XB = K
+                    xR = M
+                    xG = mValue
+                    xB = K
                 Case 3
-                    L_XR = M
-                    L_XG = N
-                    L_XB = mValue
+                    xR = M
+                    xG = N
+                    xB = mValue
                 Case 4
-                    L_XR = K
-                    L_XG = M
-                    L_XB = mValue
+                    xR = K
+                    xG = M
+                    xB = mValue
                 Case 5
-                    L_XR = mValue
-                    L_XG = M
-                    L_XB = N
+                    xR = mValue
+                    xG = M
+                    xB = N
             End Select
 
         End If
 
-        L_XR *= 255.0F
-        L_XG *= 255.0F
-        L_XB *= 255.0F
+        xR *= 255.0F
+        xG *= 255.0F
+        xB *= 255.0F
 
         ' Rounds half away from zero, e.g. 0.5 * 255 = 127.5 becomes 128.
-        Return Color.FromArgb(CType(Math.Round(L_XR, MidpointRounding.AwayFromZero), Integer), CType(Math.Round(L_XG, MidpointRounding.AwayFromZero), Integer), CType(Math.Round(L_XB, MidpointRounding.AwayFromZero), Integer))
+        Return Color.FromArgb(CType(Math.Round(xR, MidpointRounding.AwayFromZero), Integer), CType(Math.Round(xG, MidpointRounding.AwayFromZero), Integer), CType(Math.Round(xB, MidpointRounding.AwayFromZero), Integer))
 
     End Function
 

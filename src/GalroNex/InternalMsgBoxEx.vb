@@ -272,10 +272,10 @@ Friend Class InternalMsgBoxEx
     ''' Handles all three buttons. Each button's Tag holds the DialogResult that AdjustButtons
     ''' assigned to it.
     ''' </summary>
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click, Button1.Click, Button2.Click
-        Dim fButton As Control = CType(sender, Control)
+    Private Sub Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click, Button1.Click, Button2.Click
+        Dim ClickedButton As Control = CType(sender, Control)
         'logic in case user presses one of the three buttons
-        Me.DialogResult = fButton.Tag
+        Me.DialogResult = ClickedButton.Tag
 
         Me.Close()
     End Sub

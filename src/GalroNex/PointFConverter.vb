@@ -67,11 +67,11 @@ Public Class PointFConverter
         End If
         ' Lets a designer emit a New PointF(x, y) call.
         If ((destinationType Is GetType(InstanceDescriptor)) AndAlso (TypeOf value Is PointF)) Then
-            Dim pointf2 As PointF = CType(value, PointF)
+            Dim point As PointF = CType(value, PointF)
             Dim types As Type() = {GetType(Single), GetType(Single)}
             Dim constructor As ConstructorInfo = GetType(PointF).GetConstructor(types)
             If (Not constructor Is Nothing) Then
-                Return New InstanceDescriptor(constructor, New [Object]() {pointf2.X, pointf2.Y})
+                Return New InstanceDescriptor(constructor, New [Object]() {point.X, point.Y})
             End If
         End If
         Return MyBase.ConvertTo(context, culture, value, destinationType)

@@ -12,7 +12,7 @@ Public Class CalmevioBitInputArray
     Private BitInputs() As CalmevioBitInput = {}
     Private mByteGap As Integer = 4
     Private mNibbleGap As Integer = 4
-    Private mLenght As Integer = 8
+    Private mLength As Integer = 8
 
     Public Sub New()
         InitializeComponent()
@@ -27,19 +27,19 @@ Public Class CalmevioBitInputArray
                 lSize.Height = BitInputSample.Height + 4
                 ' Each bit is followed by 2 pixels of spacing except the last, plus a 2-pixel
                 ' margin on each side. The added height matches Top = 2 in Length.
-                lSize.Width = BitInputSample.Width * mLenght + (mLenght - 1) * 2 + 4
+                lSize.Width = BitInputSample.Width * mLength + (mLength - 1) * 2 + 4
             Case BorderStyle.FixedSingle
                 ' A border takes its system width on both sides, so it is counted twice.
                 lSize.Height = BitInputSample.Height + SystemInformation.BorderSize.Height * 2 + 4
-                lSize.Width = BitInputSample.Width * mLenght + SystemInformation.BorderSize.Width * 2 + (mLenght - 1) * 2 + 4
+                lSize.Width = BitInputSample.Width * mLength + SystemInformation.BorderSize.Width * 2 + (mLength - 1) * 2 + 4
             Case BorderStyle.Fixed3D
                 lSize.Height = BitInputSample.Height + SystemInformation.Border3DSize.Height * 2 + 4
-                lSize.Width = BitInputSample.Width * mLenght + SystemInformation.Border3DSize.Width * 2 + (mLenght - 1) * 2 + 4
+                lSize.Width = BitInputSample.Width * mLength + SystemInformation.Border3DSize.Width * 2 + (mLength - 1) * 2 + 4
         End Select
         ' One extra ByteGap per completed byte and one NibbleGap per completed nibble before the
         ' last bit. For Length 16 that is 15 \ 8 = 1 byte gap and 15 \ 4 = 3 nibble gaps.
-        lSize.Width += ((mLenght - 1) \ 8) * mByteGap
-        lSize.Width += ((mLenght - 1) \ 4) * mNibbleGap
+        lSize.Width += ((mLength - 1) \ 8) * mByteGap
+        lSize.Width += ((mLength - 1) \ 4) * mNibbleGap
         ' Writes go to MyBase because the MaximumSize and MinimumSize overrides below only store a
         ' field. Pinning both limits to the same size keeps the control from being resized.
         MyBase.MaximumSize = lSize
@@ -79,7 +79,7 @@ Public Class CalmevioBitInputArray
             SetSize()
             ' Rebuilds the bits so their Left positions use the new gap. The current value is
             ' kept.
-            Length = mLenght
+            Length = mLength
         End Set
     End Property
 
@@ -93,7 +93,7 @@ Public Class CalmevioBitInputArray
             If value < 0 Or value > 20 Then Throw New ArgumentOutOfRangeException("NibbleGap: Werte zwischen 0 und 20 erlaubt.")
             mNibbleGap = value
             SetSize()
-            Length = mLenght
+            Length = mLength
         End Set
     End Property
 
@@ -152,8 +152,8 @@ Public Class CalmevioBitInputArray
         End Get
         Set(ByVal value As CalmevioBitInput.ActiveColors)
             BitInputSample.ActiveColor = value
-            For Each lCheckbox As CalmevioBitInput In BitInputs
-                lCheckbox.ActiveColor = value
+            For Each lBitInput As CalmevioBitInput In BitInputs
+                lBitInput.ActiveColor = value
             Next
         End Set
     End Property
@@ -166,8 +166,8 @@ Public Class CalmevioBitInputArray
         End Get
         Set(ByVal value As Boolean)
             BitInputSample.ReadOnly = value
-            For Each lCheckbox As CalmevioBitInput In BitInputs
-                lCheckbox.ReadOnly = value
+            For Each lBitInput As CalmevioBitInput In BitInputs
+                lBitInput.ReadOnly = value
             Next
         End Set
     End Property
@@ -188,12 +188,12 @@ Public Class CalmevioBitInputArray
     <Description("Die Anzahl der Bits des Arrays.")>
     Public Property Length() As Integer
         Get
-            Return mLenght
+            Return mLength
         End Get
         Set(ByVal value As Integer)
-            ' Checked before mLenght is touched, so an invalid value leaves the layout unchanged.
+            ' Checked before mLength is touched, so an invalid value leaves the layout unchanged.
             If value < 1 Or value > 64 Then Throw New ArgumentOutOfRangeException("Der Wert für Length muss im Bereich [1 .. 64] liegen.")
-            mLenght = value
+            mLength = value
             SetSize()
             ' Read before the old bits are removed, because Value64 is computed from them.
             Dim lValue = Value64

@@ -713,8 +713,8 @@ Namespace WelbeTro
         ''' 200, text 60 wide and Right padding 5, Right gives x = 135 and Center gives x = 70.
         ''' </summary>
         Private Sub ComputeTextSize()
-            Dim ptOld As Size = Me._TextSize
-            Dim ff As Point = Me._TextLocation
+            Dim OldSize As Size = Me._TextSize
+            Dim OldLocation As Point = Me._TextLocation
 
             ' CInt rounds the measured floating-point size to whole pixels.
             Dim g As Graphics = Me.CreateGraphics()
@@ -745,7 +745,7 @@ Namespace WelbeTro
             Me._TextLocation = New Point(CInt(posX), CInt(posY))
 
             ' TextMetricChanged fires only when the location or the size actually changed.
-            If (ff <> Me._TextLocation OrElse ptOld <> Me._TextSize) Then
+            If (OldLocation <> Me._TextLocation OrElse OldSize <> Me._TextSize) Then
                 RaiseEvent TextMetricChanged(Me, New EventArgs())
             End If
         End Sub

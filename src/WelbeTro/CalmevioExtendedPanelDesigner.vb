@@ -129,11 +129,11 @@ Friend Class CalmevioExtendedPanelDesigner
                 If Not TypeOf g Is DiamondRadiusGlyph Then Return False
                 If Not button = MouseButtons.Left Then Return False
 
-                Dim dg As DiamondRadiusGlyph = DirectCast(g, DiamondRadiusGlyph)
-                dg.HasMouseCaptured = True
+                Dim DiamondGlyph As DiamondRadiusGlyph = DirectCast(g, DiamondRadiusGlyph)
+                DiamondGlyph.HasMouseCaptured = True
                 RelatedDesigner.invalidate()
-                dg.MouseDownLocation = mouseLoc
-                dg.GlyphMouseDownLocation = dg.Location
+                DiamondGlyph.MouseDownLocation = mouseLoc
+                DiamondGlyph.GlyphMouseDownLocation = DiamondGlyph.Location
                 RelatedDesigner.BehaviorService.PushCaptureBehavior(Me)
                 Return True
             Catch
@@ -145,27 +145,27 @@ Friend Class CalmevioExtendedPanelDesigner
         Public Overrides Function OnMouseMove(ByVal g As System.Windows.Forms.Design.Behavior.Glyph, ByVal button As System.Windows.Forms.MouseButtons, ByVal mouseLoc As System.Drawing.Point) As Boolean
             Try
                 If Not TypeOf g Is DiamondRadiusGlyph Then Return False
-                Dim dg As DiamondRadiusGlyph = DirectCast(g, DiamondRadiusGlyph)
-                If Not dg.HasMouseCaptured Then Return False
+                Dim DiamondGlyph As DiamondRadiusGlyph = DirectCast(g, DiamondRadiusGlyph)
+                If Not DiamondGlyph.HasMouseCaptured Then Return False
                 ' The move is measured from where the button went down, so the handle does not
                 ' jump to the cursor. For example, a press at Y 100 with the handle at 40, then
                 ' the mouse at 120, gives delY -20 and a new Y of 60.
-                Dim delY As Int32 = dg.MouseDownLocation.Y - mouseLoc.Y
-                dg.Location = New Point(dg.Location.X, dg.GlyphMouseDownLocation.Y - delY)
+                Dim delY As Int32 = DiamondGlyph.MouseDownLocation.Y - mouseLoc.Y
+                DiamondGlyph.Location = New Point(DiamondGlyph.Location.X, DiamondGlyph.GlyphMouseDownLocation.Y - delY)
 
-                Dim ControlUpperLeftAdornerWindowPos As Point = dg.RelatedBehaviorService.ControlToAdornerWindow(DirectCast(dg.RelatedControl, Control))
-                Dim Height As Int32 = dg.Location.Y - ControlUpperLeftAdornerWindowPos.Y
-                If Height < 0 Then Height = 0
+                Dim ControlUpperLeftAdornerWindowPos As Point = DiamondGlyph.RelatedBehaviorService.ControlToAdornerWindow(DirectCast(DiamondGlyph.RelatedControl, Control))
+                Dim Curvature As Int32 = DiamondGlyph.Location.Y - ControlUpperLeftAdornerWindowPos.Y
+                If Curvature < 0 Then Curvature = 0
                 ' Curvature is kept between 0 and half the panel height. At height 101, a value of
                 ' 51 is above 50.5, and CInt(50.5) gives 50.
-                If Height > dg.RelatedControl.Size.Height / 2 Then Height = CInt(dg.RelatedControl.Size.Height / 2)
-                dg.RelatedControl.ShapeCurvature = Height
-                Dim oldBounds As Rectangle = dg.Bounds
-                dg.ComputeBounds()
+                If Curvature > DiamondGlyph.RelatedControl.Size.Height / 2 Then Curvature = CInt(DiamondGlyph.RelatedControl.Size.Height / 2)
+                DiamondGlyph.RelatedControl.ShapeCurvature = Curvature
+                Dim oldBounds As Rectangle = DiamondGlyph.Bounds
+                DiamondGlyph.ComputeBounds()
                 ' Both the old and the new bounds are invalidated so the previous handle image is
                 ' erased.
                 RelatedDesigner.invalidate(oldBounds)
-                RelatedDesigner.invalidate(dg.Bounds)
+                RelatedDesigner.invalidate(DiamondGlyph.Bounds)
                 Return True
             Catch
 

@@ -232,32 +232,32 @@ Public Class CalmevioLED
     Private Function GaussianBlur(ByVal Image As Bitmap, ByVal Left As Integer, ByVal Top As Integer, _
                 ByVal Right As Integer, ByVal Bottom As Integer, ByVal BlurSize As Integer) _
                 As Bitmap
-        Dim tstBitmap As Bitmap = Image.Clone
+        Dim BlurredBitmap As Bitmap = Image.Clone
         For BlurRowIndex As Integer = Top To Bottom
             For BlurColIndex As Integer = Left To Right
-                If tstBitmap.GetPixel(BlurColIndex, BlurRowIndex).A <> 0 Then
-                    tstBitmap.SetPixel(BlurColIndex, BlurRowIndex, ColourAvg(Image, BlurSize, tstBitmap.PhysicalDimension, BlurColIndex, BlurRowIndex))
+                If BlurredBitmap.GetPixel(BlurColIndex, BlurRowIndex).A <> 0 Then
+                    BlurredBitmap.SetPixel(BlurColIndex, BlurRowIndex, ColourAvg(Image, BlurSize, BlurredBitmap.PhysicalDimension, BlurColIndex, BlurRowIndex))
                 End If
             Next
         Next
-        Return tstBitmap
+        Return BlurredBitmap
     End Function
 
     Private Sub MakeImage()
         If ControlLoaded = True Then
-            Dim tstBitmap As New Bitmap(PB.ClientSize.Width, PB.ClientSize.Height)
-            Dim bmBW As Bitmap = tstBitmap
-            Dim bmg As Graphics = Graphics.FromImage(tstBitmap)
+            Dim LedBitmap As New Bitmap(PB.ClientSize.Width, PB.ClientSize.Height)
+            Dim UnblurredBitmap As Bitmap = LedBitmap
+            Dim bmg As Graphics = Graphics.FromImage(LedBitmap)
             ' This is the top-left corner of the spot's square, not its center. Medium gives 12 -
             ' 12/2 = 6. The Double result rounds half to even, so Large gives 18 - 8.5 = 9.5 ->
             ' 10.
             Dim SpotCenterPos As Integer = CurrentSpotCenterPosition - CurrentSpotWidth / 2
             Dim sbGlass As New SolidBrush(Color.FromArgb(0, 0, 0, 0))
-            bmg.FillRectangle(sbGlass, 0, 0, bmBW.Width, bmBW.Height)
+            bmg.FillRectangle(sbGlass, 0, 0, UnblurredBitmap.Width, UnblurredBitmap.Height)
             Dim sb As New SolidBrush(CurrentColor)
             ' Pixels outside the ellipse keep alpha 0. The blur skips them and never averages them
             ' in, so the corners stay transparent.
-            bmg.FillEllipse(sb, 0, 0, bmBW.Width - 1, bmBW.Height - 1)
+            bmg.FillEllipse(sb, 0, 0, UnblurredBitmap.Width - 1, UnblurredBitmap.Height - 1)
             sbGlass.Dispose()
             sb.Dispose()
             sb = New SolidBrush(SpotColor)
@@ -271,26 +271,25 @@ Public Class CalmevioLED
             Dim BlurLeft As Integer = SpotCenterPos - CurrentBlurWidth
             If BlurLeft < 0 Then BlurLeft = 0
             Dim BlurRight As Integer = SpotCenterPos + CurrentSpotWidth + CurrentBlurWidth
-            If BlurRight > tstBitmap.Width - 1 Then BlurRight = tstBitmap.Width - 1
+            If BlurRight > LedBitmap.Width - 1 Then BlurRight = LedBitmap.Width - 1
             Dim BlurBottom As Integer = SpotCenterPos + CurrentSpotWidth + CurrentBlurWidth
-            If BlurBottom > tstBitmap.Height - 1 Then BlurBottom = tstBitmap.Height - 1
+            If BlurBottom > LedBitmap.Height - 1 Then BlurBottom = LedBitmap.Height - 1
             ' The blur reads every average from the unblurred Image and writes only into the
             ' clone, so pixels already blurred never feed into later ones.
-            tstBitmap = GaussianBlur(tstBitmap, BlurLeft, BlurTop, BlurRight, BlurBottom, CurrentBlurWidth)
+            LedBitmap = GaussianBlur(LedBitmap, BlurLeft, BlurTop, BlurRight, BlurBottom, CurrentBlurWidth)
             ' The blur returned a new bitmap, so a new Graphics is needed. The outline is drawn
             ' after the blur so it stays sharp.
-            bmg = Graphics.FromImage(tstBitmap)
+            bmg = Graphics.FromImage(LedBitmap)
             bmg.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             Dim p As New Pen(Color.DarkGray)
-            ' bmBW still refers to the bitmap from before the blur, which has the same width and
-            ' height as the blurred clone. It is disposed once the outline is drawn.
-            bmg.DrawEllipse(p, 0, 0, bmBW.Width - 1, bmBW.Height - 1)
+            ' UnblurredBitmap still refers to the bitmap from before the blur, which has the same
+            ' width and height as the blurred clone. It is disposed once the outline is drawn.
+            bmg.DrawEllipse(p, 0, 0, UnblurredBitmap.Width - 1, UnblurredBitmap.Height - 1)
             p.Dispose()
             bmg.Dispose()
-            bmBW.Dispose()
-            bmBW = Nothing
+            UnblurredBitmap.Dispose()
             Dim OldImage As Image = PB.Image
-            PB.Image = tstBitmap
+            PB.Image = LedBitmap
             If OldImage IsNot Nothing Then OldImage.Dispose()
         End If
     End Sub

@@ -266,93 +266,93 @@ Public Class CalmevioScaledPictureBox
     ''' matrix are used as raw pixels. It then restores the saved transform.
     ''' </summary>
     Public Sub DrawLine(Pen As Pen, pt1 As Point, pt2 As Point)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {pt1, pt2}
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLine(Pen, ptf(0), ptf(1))
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawLine(Pen As Pen, pt1 As PointF, pt2 As PointF)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {pt1, pt2}
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLine(Pen, ptf(0), ptf(1))
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawLine(Pen As Pen, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {New Point(x1, y1), New Point(x2, y2)}
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLine(Pen, ptf(0), ptf(1))
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
     Public Sub DrawLine(Pen As Pen, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {New PointF(x1, y1), New PointF(x2, y2)}
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLine(Pen, ptf(0), ptf(1))
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawLines(Pen As Pen, points As PointF())
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         ' Copies the array so the caller's points stay in scaled coordinates.
         Dim ptf = CType(points.Clone, PointF())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLines(Pen, ptf)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawLines(Pen As Pen, points As Point())
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = CType(points.Clone, Point())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawLines(Pen, ptf)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
 
     Public Sub DrawCurve(pen As Pen, points As Point())
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = CType(points.Clone, Point())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawCurve(pen, ptf)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
     Public Sub DrawCurve(pen As Pen, points As PointF())
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = CType(points.Clone, PointF())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawCurve(pen, ptf)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
 
     Public Sub DrawCurve(pen As Pen, points As Point(), tension As Single)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = CType(points.Clone, Point())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawCurve(pen, ptf, tension)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
     Public Sub DrawCurve(pen As Pen, points As PointF(), tension As Single)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = CType(points.Clone, PointF())
         _TransformMatrix.TransformPoints(ptf)
         _Graphics.DrawCurve(pen, ptf, tension)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawRectangle(pen As Pen, rect As Rectangle, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -364,7 +364,7 @@ Public Class CalmevioScaledPictureBox
     ''' toward lower scaled Y.
     ''' </summary>
     Public Sub DrawRectangle(pen As Pen, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {New Point(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -374,14 +374,14 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Integer = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.DrawRectangle(pen, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawRectangle(pen As Pen, rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
         DrawRectangle(pen, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
     Public Sub DrawRectangle(pen As Pen, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {New PointF(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -389,14 +389,14 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Single = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.DrawRectangle(pen, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub FillRectangle(brush As Brush, rect As Rectangle, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
         FillRectangle(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
     Public Sub FillRectangle(brush As Brush, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {New Point(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -404,14 +404,14 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Integer = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.FillRectangle(brush, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub FillRectangle(brush As Brush, rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
         FillRectangle(brush, rect.X, rect.Y, rect.Width, rect.Height, center)
     End Sub
     Public Sub FillRectangle(brush As Brush, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {New PointF(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -419,18 +419,18 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Single = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.FillRectangle(brush, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawEllipse(pen As Pen, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {New Point(x, y)}
         _TransformMatrix.TransformPoints(ptf)
         Dim x2 As Integer = IIf(center = ObjectAlignment.Center, ptf(0).X - width / 2, ptf(0).X)
         Dim y2 As Integer = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
         _Graphics.DrawEllipse(pen, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawEllipse(pen As Pen, rect As Rectangle, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -438,7 +438,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub DrawEllipse(pen As Pen, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {New PointF(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -446,7 +446,7 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Single = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.DrawEllipse(pen, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub DrawEllipse(pen As Pen, rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -454,7 +454,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub FillEllipse(brush As Brush, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New Point() {New Point(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -462,7 +462,7 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Integer = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.FillEllipse(brush, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub FillEllipse(brush As Brush, rect As Rectangle, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
@@ -470,7 +470,7 @@ Public Class CalmevioScaledPictureBox
     End Sub
 
     Public Sub FillEllipse(brush As Brush, ByVal x As Single, ByVal y As Single, ByVal width As Single, ByVal height As Single, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)
-        Dim k = _Graphics.Transform
+        Dim SavedTransform = _Graphics.Transform
         _Graphics.ResetTransform()
         Dim ptf = New PointF() {New PointF(x, y)}
         _TransformMatrix.TransformPoints(ptf)
@@ -478,7 +478,7 @@ Public Class CalmevioScaledPictureBox
         Dim y2 As Single = IIf(center = ObjectAlignment.Center, ptf(0).Y - height / 2, ptf(0).Y)
 
         _Graphics.FillEllipse(brush, x2, y2, width, height)
-        _Graphics.Transform = k
+        _Graphics.Transform = SavedTransform
     End Sub
 
     Public Sub FillEllipse(brush As Brush, rect As RectangleF, Optional ByVal center As ObjectAlignment = ObjectAlignment.Standard)

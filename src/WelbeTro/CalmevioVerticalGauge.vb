@@ -187,18 +187,18 @@ End Sub
 	''' assume stop point 1 is not above stop point 2, which both stop point setters enforce.
 	''' </summary>
 	Private Sub FillTriColor(ByVal gr As Graphics)
-		Dim zh, gh As Single
-		zh = ValueToHeight(_BarStopPoint1)
-		gh = ValueToHeight(_BarStopPoint2)
+		Dim Stop1Height, Stop2Height As Single
+		Stop1Height = ValueToHeight(_BarStopPoint1)
+		Stop2Height = ValueToHeight(_BarStopPoint2)
 		Dim br As New SolidBrush(_BarColor1)
 		Dim rc As RectangleF
 		Dim TooSmall As Boolean = False
 		Dim h As Single
-		' Example: range 0 to 100, BarRectHeight 178, stops 33 and 66, Value 50. Then zh is 58.74,
-		' gh is 117.48 and FillHeight is 89. The first band is 58.74 high, the second is 89 -
-		' 58.74 = 30.26, and the third band is never drawn.
-		If FillHeight >= zh Then
-			h = zh
+		' Example: range 0 to 100, BarRectHeight 178, stops 33 and 66, Value 50. Then Stop1Height is
+		' 58.74, Stop2Height is 117.48 and FillHeight is 89. The first band is 58.74 high, the second
+		' is 89 - 58.74 = 30.26, and the third band is never drawn.
+		If FillHeight >= Stop1Height Then
+			h = Stop1Height
 		Else
 			h = FillHeight
 			TooSmall = True
@@ -208,23 +208,24 @@ End Sub
 		gr.FillRectangle(br, rc)
 		br.Dispose()
 		If Not TooSmall Then
-			If FillHeight >= gh Then
-				h = gh
+			If FillHeight >= Stop2Height Then
+				h = Stop2Height
 			Else
 				h = FillHeight
 				TooSmall = True
 			End If
 			br = New SolidBrush(_BarColor2)
 			y = BarTop + BarHeight - h - _BarBorderWidth
-			' The second band starts where the first one ends, so its height is h minus zh, not h.
-			rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - zh)
+			' The second band starts where the first one ends, so its height is h minus Stop1Height,
+			' not h.
+			rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - Stop1Height)
 			gr.FillRectangle(br, rc)
 			br.Dispose()
 			If Not TooSmall Then
 				h = FillHeight
 				br = New SolidBrush(_BarColor3)
 				y = BarTop + BarHeight - h - _BarBorderWidth
-				rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - gh)
+				rc = New RectangleF(BarLeft + _BarBorderWidth, y, _BarWidth - 2 * _BarBorderWidth, h - Stop2Height)
 				gr.FillRectangle(br, rc)
 				br.Dispose()
 			End If
