@@ -280,20 +280,20 @@ Public Class CalmevioExtendedMsgBox
     ''' tested bit by bit.
     ''' </summary>
     <Flags()> Public Enum MsgBoxExStyle As Integer
-        Critical = &H10S
-        Question = &H20S
-        Exclamation = &H30S
-        Information = &H40S
+        Critical = &H10
+        Question = &H20
+        Exclamation = &H30
+        Information = &H40
         MsgBoxSetForeground = &H10000
-        DefaultButton1 = &H0S
-        DefaultButton2 = &H100S
-        DefaultButton3 = &H200S
-        OkOnly = &H0S
-        OkCancel = &H1S
-        RetryCancel = &H5S
-        YesNo = &H4S
-        YesNoCancel = &H3S
-        AbortRetryIgnore = &H2S
+        DefaultButton1 = &H0
+        DefaultButton2 = &H100
+        DefaultButton3 = &H200
+        OkOnly = &H0
+        OkCancel = &H1
+        RetryCancel = &H5
+        YesNo = &H4
+        YesNoCancel = &H3
+        AbortRetryIgnore = &H2
     End Enum
 
     Public Enum MsgTypes

@@ -171,9 +171,9 @@ Public Structure HSV
         End If
 
         ' Scales each channel to 0..1, e.g. 128 becomes about 0.502.
-        xR = CSng(R / 255.0F)
-        xG = CSng(G / 255.0F)
-        xB = CSng(B / 255.0F)
+        xR = R / 255.0F
+        xG = G / 255.0F
+        xB = B / 255.0F
 
         xMin = Math.Min(Math.Min(xR, xG), xB)
         xMax = Math.Max(Math.Max(xR, xG), xB)

@@ -11,7 +11,6 @@ Namespace GalroNex
 Public Class PointFConverter
     Inherits TypeConverter
 
-    ' Methods
     Public Overrides Function CanConvertFrom(ByVal context As ITypeDescriptorContext, ByVal sourceType As Type) As Boolean
         Return ((sourceType Is GetType(String)) OrElse MyBase.CanConvertFrom(context, sourceType))
     End Function
@@ -20,8 +19,8 @@ Public Class PointFConverter
         Return ((destinationType Is GetType(InstanceDescriptor)) OrElse MyBase.CanConvertTo(context, destinationType))
     End Function
 
-    Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As [Object]) As [Object]
-        Dim str As String = (TryCast(value, String))
+    Public Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object) As Object
+        Dim str As String = TryCast(value, String)
         If (str Is Nothing) Then
             Return MyBase.ConvertFrom(context, culture, value)
         End If
@@ -52,7 +51,7 @@ Public Class PointFConverter
         Throw New ArgumentException("TextParseFailedFormat")
     End Function
 
-    Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As [Object], ByVal destinationType As Type) As [Object]
+    Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
         If (destinationType Is Nothing) Then
             Throw New ArgumentNullException("destinationType")
         End If
@@ -71,13 +70,13 @@ Public Class PointFConverter
             Dim types As Type() = {GetType(Single), GetType(Single)}
             Dim constructor As ConstructorInfo = GetType(PointF).GetConstructor(types)
             If (Not constructor Is Nothing) Then
-                Return New InstanceDescriptor(constructor, New [Object]() {point.X, point.Y})
+                Return New InstanceDescriptor(constructor, New Object() {point.X, point.Y})
             End If
         End If
         Return MyBase.ConvertTo(context, culture, value, destinationType)
     End Function
 
-    Public Overrides Function CreateInstance(ByVal context As ITypeDescriptorContext, ByVal propertyValues As IDictionary) As [Object]
+    Public Overrides Function CreateInstance(ByVal context As ITypeDescriptorContext, ByVal propertyValues As IDictionary) As Object
         Return New PointF(CSng(propertyValues("X")), CSng(propertyValues("Y")))
     End Function
 
@@ -85,10 +84,9 @@ Public Class PointFConverter
         Return True
     End Function
 
-    Public Overrides Function GetProperties(ByVal context As ITypeDescriptorContext, ByVal value As [Object], ByVal attributes As Attribute()) As PropertyDescriptorCollection
-        Dim s() As String = {"X", "Y"}
+    Public Overrides Function GetProperties(ByVal context As ITypeDescriptorContext, ByVal value As Object, ByVal attributes As Attribute()) As PropertyDescriptorCollection
         ' Sorting fixes the grid order to X before Y.
-        Return TypeDescriptor.GetProperties(GetType(PointF), attributes).Sort(s)
+        Return TypeDescriptor.GetProperties(GetType(PointF), attributes).Sort(New String() {"X", "Y"})
     End Function
 
     Public Overrides Function GetPropertiesSupported(ByVal context As ITypeDescriptorContext) As Boolean

@@ -61,7 +61,7 @@ Friend Class CalmevioExtendedPanelDesigner
         Public Overrides Sub Paint(ByVal pe As PaintEventArgs)
             Try
                 ' The handle is only drawn while this panel is the primary selection.
-                If CType(Me.RelatedDesigner.SelectionService.PrimarySelection, Object) IsNot Me.RelatedDesigner.Control Then
+                If Me.RelatedDesigner.SelectionService.PrimarySelection IsNot Me.RelatedDesigner.Control Then
                     Exit Sub
                 End If
 
@@ -153,7 +153,7 @@ Friend Class CalmevioExtendedPanelDesigner
                 Dim delY As Int32 = DiamondGlyph.MouseDownLocation.Y - mouseLoc.Y
                 DiamondGlyph.Location = New Point(DiamondGlyph.Location.X, DiamondGlyph.GlyphMouseDownLocation.Y - delY)
 
-                Dim ControlUpperLeftAdornerWindowPos As Point = DiamondGlyph.RelatedBehaviorService.ControlToAdornerWindow(DirectCast(DiamondGlyph.RelatedControl, Control))
+                Dim ControlUpperLeftAdornerWindowPos As Point = DiamondGlyph.RelatedBehaviorService.ControlToAdornerWindow(DiamondGlyph.RelatedControl)
                 Dim Curvature As Int32 = DiamondGlyph.Location.Y - ControlUpperLeftAdornerWindowPos.Y
                 If Curvature < 0 Then Curvature = 0
                 ' Curvature is kept between 0 and half the panel height. At height 101, a value of

@@ -234,13 +234,13 @@ Public Class CalmevioScaledPictureBox
         If DesignMode AndAlso DrawCoordinates Then
             _Graphics.DrawString(Origin.ToString, SystemFonts.DialogFont, Brushes.Brown, 5, Height - 20)
             Dim s = "{Width=" & _ScaledSize.Width & "}"
-            Dim sz = _Graphics.MeasureString(s.ToString, SystemFonts.DialogFont)
+            Dim sz = _Graphics.MeasureString(s, SystemFonts.DialogFont)
             _Graphics.DrawString(s, SystemFonts.DialogFont, Brushes.Brown, Width - sz.Width - 5, Height - sz.Height - 5)
             s = "{Height=" & _ScaledSize.Height & "}"
-            sz = _Graphics.MeasureString(s.ToString, SystemFonts.DialogFont)
+            sz = _Graphics.MeasureString(s, SystemFonts.DialogFont)
             _Graphics.DrawString(s, SystemFonts.DialogFont, Brushes.Brown, 5, 5)
             s = "{X=" & _ScaledSize.Width + _Origin.X & ", Y=" & _ScaledSize.Height + _Origin.Y & "}"
-            sz = _Graphics.MeasureString(s.ToString, SystemFonts.DialogFont)
+            sz = _Graphics.MeasureString(s, SystemFonts.DialogFont)
             _Graphics.DrawString(s, SystemFonts.DialogFont, Brushes.Brown, Width - sz.Width - 5, 5)
         End If
     End Sub

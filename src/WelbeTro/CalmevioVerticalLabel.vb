@@ -4,7 +4,7 @@ Namespace WelbeTro
 Public Class CalmevioVerticalLabel
 
 	Sub New()
-		MyBase.new
+		MyBase.New()
 		InitializeComponent()
 	End Sub
 	Private bmp As New Drawing.Bitmap(1, 1)
