@@ -9,7 +9,7 @@ Namespace WelbeTro
 Public Class CalmevioBitInput
     Inherits System.Windows.Forms.UserControl
 
-#Region "Declartions"
+#Region "Declarations"
 #Region "Properties public"
     <DefaultValue(False)> _
     <System.ComponentModel.Description("Gibt an, ob sich das Steuerelement im aktivierten Zustand befindet.")> _

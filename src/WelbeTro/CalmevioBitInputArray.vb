@@ -227,7 +227,7 @@ Public Class CalmevioBitInputArray
         End Set
     End Property
 
-#Region "Geerbt, Review was geht."
+#Region "Geerbt"
 
     ''' <summary>
     ''' These inherited members only store a private field and never reach the base control. They

@@ -15,7 +15,7 @@ Public Class CalmevioLabeledVerticalTrackBar
         Right
     End Enum
 
-#Region "Designer Properies"
+#Region "Designer Properties"
 
     ''' <summary>
     ''' These are hidden from the designer and IntelliSense. The values are stored here only, and
