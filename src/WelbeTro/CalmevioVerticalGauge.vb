@@ -699,9 +699,9 @@ End Sub
             End If
             _Value = Value
             ComputeGraphics()
-            Dim rds As New Region(BarBorderRect)
-            Invalidate(rds)
-            rds.Dispose()
+            Dim BarRegion As New Region(BarBorderRect)
+            Invalidate(BarRegion)
+            BarRegion.Dispose()
         End Set
     End Property
 
