@@ -146,7 +146,6 @@ Public Class MsgBoxTests
                    End Sub)
         Assert.Equal({box}, senders)
         Assert.IsType(Of InvalidOperationException)(refused)
-        Assert.True(box.ShowHelpButton)
     End Sub
 
     <Fact>

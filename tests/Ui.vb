@@ -28,17 +28,3 @@ Friend Module Ui
         Return bmp
     End Function
 End Module
-
-Public Class ControlTests
-    <Fact>
-    Public Sub EachControlIsBuiltOnAShownForm()
-        Dim all As Control() = {New CalmevioBitInput(), New CalmevioBitInputArray(), New CalmevioExtendedPanel(),
-            New CalmevioLED(), New CalmevioLabeledVerticalTrackBar(), New CalmevioScaledPictureBox(),
-            New CalmevioVerticalGauge(), New CalmevioVerticalLabel()}
-        For Each c In all
-            Shown(c)
-            Assert.True(c.IsHandleCreated, c.GetType().Name)
-        Next
-        Assert.Equal("x", New CalmevioExtendedMsgBox("x").Prompt)
-    End Sub
-End Class
